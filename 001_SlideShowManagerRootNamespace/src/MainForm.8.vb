@@ -1,0 +1,11 @@
+Imports STPadLibNet
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class
