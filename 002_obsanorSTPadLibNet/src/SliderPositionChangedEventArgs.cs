@@ -1,0 +1,8 @@
+using System;
+
+namespace obsanor.STPadLibNet
+{
+    public class SliderPositionChangedEventArgs : EventArgs
+    {
+    }
+}
