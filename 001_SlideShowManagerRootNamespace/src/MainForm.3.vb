@@ -422,11 +422,11 @@ Partial Public Class MainForm
     Private Sub AlphaSetRemoteNameAndOffset(ByVal i As Integer, ByVal sImageFileName As String, ByVal offset As Point)
         Dim sSubName As String = "AlphaSetRemoteNameAndOffset:"
         Try
-            ' The file name is the text after the last backslash, and the folder is dropped. Two
-            ' images with the same file name from different folders therefore get the same remote
-            ' name. A path with no backslash is used whole, and an empty path gives just
+            ' The file name is the text after the last backslash or slash, and the folder is
+            ' dropped. Two images with the same file name from different folders therefore get the
+            ' same remote name. A path with neither is used whole, and an empty path gives just
             ' "AlphaDirectory\".
-            Dim sArr() As String = sImageFileName.Split("\")
+            Dim sArr() As String = sImageFileName.Split("\"c, "/"c)
             Dim sFileName As String = sArr(UBound(sArr))
             m_AlphaSlideShowConfiguration.m_Configurations(i).m_sRemoteImageFileName = "AlphaDirectory" + "\" + sFileName
             m_AlphaSlideShowConfiguration.m_Configurations(i).m_nX = offset.X
@@ -441,7 +441,7 @@ Partial Public Class MainForm
         Dim sSubName As String = "OmegaSetRemoteNameAndOffset:"
         Try
             ' Same naming rule as for Alpha, with the Omega directory prefix.
-            Dim sArr() As String = sImageFileName.Split("\")
+            Dim sArr() As String = sImageFileName.Split("\"c, "/"c)
             Dim sFileName As String = sArr(UBound(sArr))
             m_OmegaSlideShowConfiguration.m_Configurations(i).m_sRemoteImageFileName = "OmegaDirectory" + "\" + sFileName
             m_OmegaSlideShowConfiguration.m_Configurations(i).m_nX = offset.X
@@ -456,7 +456,7 @@ Partial Public Class MainForm
         Dim sSubName As String = "GammaSetRemoteNameAndOffset:"
         Try
             ' Same naming rule as for Alpha, with the Gamma directory prefix.
-            Dim sArr() As String = sImageFileName.Split("\")
+            Dim sArr() As String = sImageFileName.Split("\"c, "/"c)
             Dim sFileName As String = sArr(UBound(sArr))
             m_GammaSlideShowConfiguration.m_Configurations(i).m_sRemoteImageFileName = "GammaDirectory" + "\" + sFileName
             m_GammaSlideShowConfiguration.m_Configurations(i).m_nX = offset.X
@@ -471,7 +471,7 @@ Partial Public Class MainForm
         Dim sSubName As String = "DeltaSetRemoteNameAndOffset:"
         Try
             ' Same naming rule as for Alpha, with the Delta directory prefix.
-            Dim sArr() As String = sImageFileName.Split("\")
+            Dim sArr() As String = sImageFileName.Split("\"c, "/"c)
             Dim sFileName As String = sArr(UBound(sArr))
             m_DeltaSlideShowConfiguration.m_Configurations(i).m_sRemoteImageFileName = "DeltaDirectory" + "\" + sFileName
             m_DeltaSlideShowConfiguration.m_Configurations(i).m_nX = offset.X
@@ -487,7 +487,7 @@ Partial Public Class MainForm
         Try
             ' Same naming rule as for Alpha, with the Sigma directory prefix. No offset is
             ' recorded for Sigma.
-            Dim sArr() As String = sImageFileName.Split("\")
+            Dim sArr() As String = sImageFileName.Split("\"c, "/"c)
             Dim sFileName As String = sArr(UBound(sArr))
             m_SigmaSlideShowConfiguration.m_Configurations(i).m_sRemoteImageFileName = "SigmaDirectory" + "\" + sFileName
         Catch exc As Exception

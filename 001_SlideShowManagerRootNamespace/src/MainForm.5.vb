@@ -99,18 +99,18 @@ Partial Public Class MainForm
                             ' File.Copy without the overwrite flag throws IOException when the
                             ' target already exists.
                             sLine = sNetworkDriveName & "RemoteSettings.xml"
-                            ' This is an exact, case-sensitive string match against GetFiles
-                            ' output, which is built from the same folder string. A differently
-                            ' cased or differently written name would not match, and the later
-                            ' copy would then throw.
-                            If files(CInt(lIndex)) = sLine Then
+                            ' This is an exact, case-sensitive match of the file names, since
+                            ' GetFiles may join the folder and the name with a separator of its
+                            ' own. A differently cased name would not match, and the later copy
+                            ' would then throw.
+                            If Path.GetFileName(files(CInt(lIndex))) = Path.GetFileName(sLine) Then
                                 System.IO.File.Delete(files(CInt(lIndex)))
                             End If
                             ' ClientSettings.xml is deleted only when it will be copied again.
                             ' Otherwise the copy on the share is kept as it is.
                             If m_bRemoteServerConfigChanged Then
                                 sLine = sNetworkDriveName & "ClientSettings.xml"
-                                If files(CInt(lIndex)) = sLine Then
+                                If Path.GetFileName(files(CInt(lIndex))) = Path.GetFileName(sLine) Then
                                     System.IO.File.Delete(files(CInt(lIndex)))
                                 End If
                             End If

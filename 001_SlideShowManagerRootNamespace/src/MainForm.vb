@@ -153,8 +153,10 @@ Partial Public Class MainForm
         Try
             Cursor = Cursors.WaitCursor
 
-            ' Application.Exit returns to this handler after asking all message loops to end, so
-            ' the cursor reset below still runs.
+            ' The window is closed first, so that FormClosed saves the settings on runtimes whose
+            ' Application.Exit does not raise it. Application.Exit returns to this handler after
+            ' asking all message loops to end, so the cursor reset below still runs.
+            Me.Close()
             Application.Exit()
 
             Cursor = Cursors.Default

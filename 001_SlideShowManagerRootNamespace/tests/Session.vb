@@ -90,6 +90,33 @@ Friend NotInheritable Class Session
         Return sPath
     End Function
 
+    ''' <summary>
+    ''' Loads a picture into a slot the way a slot's Open button goes on after its file dialog:
+    ''' LoadPicture with the chosen file, then the slot's file name, remote name and offset.
+    ''' </summary>
+    Public Shared Function LoadSlot(ByVal form As MainForm, ByVal model As String, ByVal index As Integer, ByVal file As String) As SlideShowImageCtl
+        Dim displaySizes As New Dictionary(Of String, Size) From {
+            {"Alpha", New Size(768, 1366)}, {"Omega", New Size(640, 480)}, {"Gamma", New Size(800, 480)},
+            {"Delta", New Size(1280, 800)}, {"Sigma", New Size(320, 160)}}
+        Dim slot As SlideShowImageCtl = DirectCast(DirectCast(Field(form, model & "SlideShowImagePanel"), Panel).Controls(index), SlideShowImageCtl)
+        Dim args() As Object = {slot, displaySizes(model), file, New Point()}
+        CallPrivate(form, "LoadPicture", args)
+        Field(form, "m_" & model & "SlideShowConfiguration").m_Configurations(index).m_sLocalImageFileName = file
+        If model = "Sigma" Then
+            CallPrivate(form, "SigmaSetRemoteName", index, file)
+        Else
+            CallPrivate(form, model & "SetRemoteNameAndOffset", index, file, args(3))
+        End If
+        Return slot
+    End Function
+
+    ''' <summary>Types a character into a text box; True when the program swallowed it.</summary>
+    Public Shared Function TypeRefused(ByVal box As TextBox, ByVal character As Char) As Boolean
+        Dim e As New KeyPressEventArgs(character)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {e})
+        Return e.Handled
+    End Function
+
     ''' <summary>The next question (a Yes/No message box) gets this answer; unqueued questions get No.</summary>
     Public Sub AnswerQuestion(ByVal answer As DialogResult)
         m_Questions.Enqueue(answer)
@@ -118,7 +145,10 @@ Friend NotInheritable Class Session
                     form.DialogResult = DialogResult.OK
                 End If
             ElseIf m_Dialogs.Count > 0 Then
-                m_Dialogs.Dequeue()(form)
+                ' Run after this tick returns: the timer does not tick again while its handler runs,
+                ' and the dialog may show message boxes of its own.
+                Dim action As Action(Of Form) = m_Dialogs.Dequeue()
+                form.BeginInvoke(New Action(Sub() action(form)))
             End If
         Next
     End Sub
@@ -136,14 +166,18 @@ Friend NotInheritable Class Session
         Return True
     End Function
 
+    ''' <summary>A field of the program's, or the control a WithEvents field holds.</summary>
     Public Shared Function Field(ByVal target As Object, ByVal name As String) As Object
-        Dim info As FieldInfo = Nothing
         Dim type As Type = target.GetType()
-        While info Is Nothing AndAlso type IsNot Nothing
-            info = type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        While type IsNot Nothing
+            Dim info As FieldInfo = If(type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance),
+                                       type.GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance))
+            If info IsNot Nothing Then
+                Return info.GetValue(target)
+            End If
             type = type.BaseType
         End While
-        Return info.GetValue(target)
+        Throw New MissingFieldException(target.GetType().Name, name)
     End Function
 
     ''' <summary>Calls a private method of the program, handing ByRef arguments back in args.</summary>
