@@ -96,8 +96,9 @@ Friend NotInheritable Class Session
     ''' </summary>
     Public Shared Function LoadSlot(ByVal form As MainForm, ByVal model As String, ByVal index As Integer, ByVal file As String) As SlideShowImageCtl
         Dim displaySizes As New Dictionary(Of String, Size) From {
-            {"Alpha", New Size(768, 1366)}, {"Omega", New Size(640, 480)}, {"Gamma", New Size(800, 480)},
-            {"Delta", New Size(1280, 800)}, {"Sigma", New Size(320, 160)}}
+            {"Alpha", New Size(G_CN_ALPHA_WIDTH, G_CN_ALPHA_HEIGHT)}, {"Omega", New Size(G_CN_OMEGA_WIDTH, G_CN_OMEGA_HEIGHT)},
+            {"Gamma", New Size(G_CN_GAMMA_WIDTH, G_CN_GAMMA_HEIGHT)}, {"Delta", New Size(G_CN_DELTA_WIDTH, G_CN_DELTA_HEIGHT)},
+            {"Sigma", New Size(G_CN_SIGMA_WIDTH, G_CN_SIGMA_HEIGHT)}}
         Dim slot As SlideShowImageCtl = DirectCast(DirectCast(Field(form, model & "SlideShowImagePanel"), Panel).Controls(index), SlideShowImageCtl)
         Dim args() As Object = {slot, displaySizes(model), file, New Point()}
         CallPrivate(form, "LoadPicture", args)
