@@ -8,8 +8,9 @@ namespace obsanor.STPadLibNet.Example
 {
     /// <summary>
     /// A host program's use of STPadLibControl: opens the first pad, shows a line of text on it and
-    /// captures a signature, which Confirm saves as signature.png and Cancel erases. Every event the
-    /// control forwards is written to the console.
+    /// captures a signature, which Confirm saves as signature.png and Cancel erases; either then starts
+    /// the next signature. Every event the control forwards, and every call it refuses, is written to
+    /// the console.
     /// </summary>
     public class ExampleForm : Form
     {
@@ -32,8 +33,8 @@ namespace obsanor.STPadLibNet.Example
             m_Pad.SensorTimeoutOccured += (sender, e) => Console.WriteLine("SensorTimeoutOccured " + e.pointsCount);
             m_Pad.DisplayScrollPosChanged += (sender, e) => Console.WriteLine("DisplayScrollPosChanged " + e.xPos + " " + e.yPos);
             m_Pad.DeviceDisconnected += (sender, e) => Console.WriteLine("DeviceDisconnected " + e.index);
-            confirm.Click += (sender, e) => Confirm();
-            cancel.Click += (sender, e) => m_Pad.SignatureCancel(EraseOption.Signature);
+            confirm.Click += (sender, e) => { Report(Confirm); Report(m_Pad.SignatureStart); };
+            cancel.Click += (sender, e) => { Report(() => m_Pad.SignatureCancel(EraseOption.Signature)); Report(m_Pad.SignatureStart); };
 
             m_Pad.DeviceSetComPort("HID;all;");
             m_Pad.DeviceOpen(0);
@@ -54,6 +55,19 @@ namespace obsanor.STPadLibNet.Example
             string path = Path.Combine(Environment.CurrentDirectory, "signature.png");
             m_Pad.SignatureSaveAsFileEx(path, 0, 0, 0, ImageFormat.Png, 3, Color.DarkBlue, SignatureImageFlag.None);
             Console.WriteLine("saved " + path);
+        }
+
+        // a call the pad library refuses is written to the console, as the events are
+        private static void Report(Action call)
+        {
+            try
+            {
+                call();
+            }
+            catch (STPadException ex)
+            {
+                Console.WriteLine("STPadException " + ex.ErrorCode + " " + ex.Message);
+            }
         }
 
         [STAThread]

@@ -174,6 +174,8 @@ namespace obsanor.STPadLibNet
 			{
 				throw GetSTPadLib().CreateException(nRet);
 			}
+
+			Invalidate();
 		}
 
 		//-----------------------------------------------------------------
@@ -259,6 +261,8 @@ namespace obsanor.STPadLibNet
 				STPadLibDLL.CSTPadCtrl_SetCtrlOption_BackColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
+
+				Invalidate();
 			}
 		}
 
@@ -293,6 +297,8 @@ namespace obsanor.STPadLibNet
 				STPadLibDLL.CSTPadCtrl_SetCtrlOption_RectColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
+
+				Invalidate();
 			}
 		}
 
@@ -327,6 +333,8 @@ namespace obsanor.STPadLibNet
 				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
+
+				Invalidate();
 			}
 		}
 
@@ -349,6 +357,8 @@ namespace obsanor.STPadLibNet
 				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenWidth(GetSTPadCtrl(), (short)(value));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
+
+				Invalidate();
 			}
 		}
 
@@ -373,6 +383,8 @@ namespace obsanor.STPadLibNet
 				STPadLibDLL.CSTPadCtrl_SetCtrlOption_MirrorDisplay(GetSTPadCtrl(), (short)(value));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
+
+				Invalidate();
 			}
 		}
 
@@ -449,6 +461,8 @@ namespace obsanor.STPadLibNet
 			{
 				throw GetSTPadLib().CreateException(nRet);
 			}
+
+			Invalidate();
 		}
 
 		public void DeviceOpen(int index)
@@ -878,11 +892,13 @@ namespace obsanor.STPadLibNet
 		public void SignatureStart()
 		{
 			GetSTPadLib().SignatureStart();
+			Invalidate();
 		}
 
 		public void SignatureRetry()
 		{
 			GetSTPadLib().SignatureRetry();
+			Invalidate();
 		}
 
 		public int SignatureStop()
@@ -919,6 +935,8 @@ namespace obsanor.STPadLibNet
 			{
 				throw GetSTPadLib().CreateException(nRet);
 			}
+
+			Invalidate();
 		}
 
 		// STPadLibControlM::SignatureCancel

@@ -69,11 +69,15 @@ namespace obsanor.STPadLibNet.Tests
             using (new StandIn(StandIn.DeltaUsb))
             using (PenControl pad = new PenControl(640, 400))
             {
+                bool repaint = false;
+                pad.Invalidated += (sender, e) => repaint = true;
                 pad.DeviceOpen(0);
                 pad.SignatureStart();
                 pad.Drag(Stroke);
 
+                repaint = false;
                 pad.ControlErase();
+                Assert.True(repaint);
                 using (Bitmap painted = pad.Painted())
                 {
                     Assert.False(HasColour(painted, pad.ControlPenColor));
@@ -83,7 +87,9 @@ namespace obsanor.STPadLibNet.Tests
                 Assert.Equal(new[] { 40, 160, 600, 160 }, new[] { left, top, right, bottom });
 
                 pad.Drag(Stroke);
+                repaint = false;
                 pad.SignatureCancel(EraseOption.Signature);
+                Assert.True(repaint);
                 using (Bitmap painted = pad.Painted())
                 {
                     Assert.False(HasColour(painted, pad.ControlPenColor));
