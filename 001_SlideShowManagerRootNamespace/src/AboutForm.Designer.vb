@@ -130,6 +130,8 @@ Partial Class AboutForm
         '
         'MenuStrip
         '
+        ' Set before the item joins the strip: Mono registers the shortcut key of an item on a hidden strip only then.
+        Me.HelpMenuItem.ShortcutKeys = System.Windows.Forms.Keys.F1
         Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HelpMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(9, 9)
         Me.MenuStrip.Name = "MenuStrip"
@@ -141,7 +143,6 @@ Partial Class AboutForm
         'HelpMenuItem
         '
         Me.HelpMenuItem.Name = "HelpMenuItem"
-        Me.HelpMenuItem.ShortcutKeys = System.Windows.Forms.Keys.F1
         Me.HelpMenuItem.Size = New System.Drawing.Size(44, 20)
         Me.HelpMenuItem.Text = "Help"
         '

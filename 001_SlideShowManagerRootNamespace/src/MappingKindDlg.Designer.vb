@@ -186,6 +186,8 @@ Partial Class MappingKindDlg
         '
         'MenuStrip
         '
+        ' Set before the item joins the strip: Mono registers the shortcut key of an item on a hidden strip only then.
+        Me.HelpMenuItem.ShortcutKeys = System.Windows.Forms.Keys.F1
         Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HelpMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
@@ -197,7 +199,6 @@ Partial Class MappingKindDlg
         'HelpMenuItem
         '
         Me.HelpMenuItem.Name = "HelpMenuItem"
-        Me.HelpMenuItem.ShortcutKeys = System.Windows.Forms.Keys.F1
         Me.HelpMenuItem.Size = New System.Drawing.Size(44, 20)
         Me.HelpMenuItem.Text = "Help"
         '

@@ -16,8 +16,11 @@ Public Class HelpTests
             help.Close()
 
             Dim about As String = Nothing
+            Dim helpOnF1 As Boolean = False
             session.OnDialog(Of AboutForm)(
                 Sub(dialog)
+                    Session.PressKey(dialog.OKButton, Keys.F1)
+                    helpOnF1 = Application.OpenForms.OfType(Of HelpForm)().Any(Function(window) window.Visible)
                     about = String.Join(" | ", dialog.LabelProductName.Text, dialog.LabelVersion.Text, dialog.LabelCopyright.Text,
                                         dialog.LabelCompanyName.Text, dialog.TextBoxDescription.Text)
                     GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(
@@ -30,6 +33,7 @@ Public Class HelpTests
             Assert.Matches("^SlideShow-Manager \| Version \d+\.\d+\.\d+\.\d+ \| [^|]+ \| [^|]+ \| " &
                            "Lays out the slideshow images of the signature pads, uploads them to a folder on the remote server and transfers them to the attached pads\.$",
                            about)
+            Assert.True(helpOnF1)
             Assert.True(Application.OpenForms.OfType(Of HelpForm)().Single().Visible)
 
             form.AlphaDurationTextBox.Text = "7"

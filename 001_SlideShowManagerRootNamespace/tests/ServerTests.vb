@@ -29,7 +29,7 @@ Public Class ServerTests
                 Sub(dialog)
                     dialog.UNCPathRadioButton.PerformClick()
                     dialog.UNCPathTextBox.Text = "\\server\slides"
-                    dialog.HelpMenuItem.PerformClick()
+                    Session.PressKey(dialog.UNCPathTextBox, Keys.F1)
                     dialog.Cancel_Button.PerformClick()
                 End Sub)
 

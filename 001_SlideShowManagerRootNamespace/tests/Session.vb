@@ -118,6 +118,13 @@ Friend NotInheritable Class Session
         Return e.Handled
     End Function
 
+    ''' <summary>Presses a key as the keyboard does: focuses the control and hands its window's key processing the key-down message.</summary>
+    Public Shared Sub PressKey(ByVal target As Control, ByVal key As Keys)
+        target.Focus()
+        Dim message As Message = Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        target.PreProcessControlMessage(message)
+    End Sub
+
     ''' <summary>The next question (a Yes/No message box) gets this answer; unqueued questions get No.</summary>
     Public Sub AnswerQuestion(ByVal answer As DialogResult)
         m_Questions.Enqueue(answer)
