@@ -212,13 +212,14 @@ Partial Public Class MainForm
                 displaySize.Width = 768
                 displaySize.Height = 1366
                 ' sImageFileName is empty here, so LoadPicture always shows the file dialog. On
-                ' cancel it stays empty and offset stays (0, 0). The slot's local name is then
-                ' cleared, and its remote name becomes "AlphaDirectory\" with no file part. If the
+                ' cancel it stays empty, and the slot keeps its image and both names. If the
                 ' chosen file cannot be opened as a picture, LoadPicture reports that itself and
                 ' still returns the chosen name with offset (0, 0), and both are stored.
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
-                m_AlphaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
-                AlphaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                If sImageFileName <> String.Empty Then
+                    m_AlphaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
+                    AlphaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                End If
             End If
             Me.Cursor = Cursors.Default
         Catch exc As Exception
@@ -249,8 +250,10 @@ Partial Public Class MainForm
                 displaySize.Width = 640
                 displaySize.Height = 480
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
-                m_OmegaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
-                OmegaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                If sImageFileName <> String.Empty Then
+                    m_OmegaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
+                    OmegaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                End If
             End If
             Me.Cursor = Cursors.Default
         Catch exc As Exception
@@ -281,8 +284,10 @@ Partial Public Class MainForm
                 displaySize.Width = 800
                 displaySize.Height = 480
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
-                m_GammaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
-                GammaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                If sImageFileName <> String.Empty Then
+                    m_GammaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
+                    GammaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                End If
             End If
             Me.Cursor = Cursors.Default
         Catch exc As Exception
@@ -313,8 +318,10 @@ Partial Public Class MainForm
                 displaySize.Width = 1280
                 displaySize.Height = 800
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
-                m_DeltaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
-                DeltaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                If sImageFileName <> String.Empty Then
+                    m_DeltaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
+                    DeltaSetRemoteNameAndOffset(nIndex, sImageFileName, offset)
+                End If
             End If
             Me.Cursor = Cursors.Default
         Catch exc As Exception
@@ -347,8 +354,10 @@ Partial Public Class MainForm
                 displaySize.Width = 320
                 displaySize.Height = 160
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
-                m_SigmaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
-                SigmaSetRemoteName(nIndex, sImageFileName)
+                If sImageFileName <> String.Empty Then
+                    m_SigmaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
+                    SigmaSetRemoteName(nIndex, sImageFileName)
+                End If
             End If
             Me.Cursor = Cursors.Default
         Catch exc As Exception
@@ -404,10 +413,17 @@ Partial Public Class MainForm
                 minifiedImage = New Bitmap(CInt(maxImage.Width * widthFactor), CInt(maxImage.Height * heightFactor))
                 Dim graph As Graphics = Graphics.FromImage(minifiedImage)
                 graph.DrawImage(maxImage, 0, 0, minifiedImage.Width, minifiedImage.Height)
+                graph.Dispose()
+                ' Releases the picture file, which the full-size bitmap keeps open.
+                maxImage.Dispose()
                 ' CenterImage places the scaled image in the middle of the box, matching the
                 ' centring offset computed above.
                 imageCtl.PreviewPictureBox.SizeMode = PictureBoxSizeMode.CenterImage
+                Dim replacedImage As Image = imageCtl.PreviewPictureBox.Image
                 imageCtl.PreviewPictureBox.Image = minifiedImage
+                If replacedImage IsNot Nothing Then
+                    replacedImage.Dispose()
+                End If
                 ' The tooltip holds the full local path, since the preview shows no name.
                 ImagePathToolTip.SetToolTip(imageCtl.PreviewPictureBox, sImageFileName)
                 EnableElementsAfterLoad(imageCtl)

@@ -391,7 +391,7 @@ Partial Public Class MainForm
                             End If
                         Next lIndex
                         ' Reached only when no exception occurred. The mapping made above is
-                        ' released here.
+                        ' released here, or in the Catch below after an exception.
                         If Not MainModule.UnMapDrive(sNetworkDriveName, True) Then
                             MsgBox(String.Format(g_LocRM.GetString("STR_TheNetworkDriveConnectionToXCouldNotBeInterrupted"), sNetworkDriveName, m_UNCPathConfiguration.m_sPath), MsgBoxStyle.Critical, m_sApplicationTitle)
                         End If
@@ -403,6 +403,10 @@ Partial Public Class MainForm
             Cursor = Cursors.Default
         Catch ex As Exception
             Cursor = Cursors.Default
+            ' sNetworkPath is set only after a drive letter has been mapped for a UNC path.
+            If sNetworkPath <> String.Empty Then
+                MainModule.UnMapDrive(sNetworkDriveName, True)
+            End If
             MsgBox(sFunctionName & " " & ex.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub

@@ -72,9 +72,9 @@ Public Class MappingKindDlg
             ' their designer state and the kind is kept as passed.
             Select Case m_ePathMappingKind
                 Case pathMappingKind.PMK_MappedNetworkDrive
-                    MappedNetworkDriveRadioButton.PerformClick()
+                    MappedNetworkDriveRadioButton.Checked = True
                 Case pathMappingKind.PMK_UNCPath
-                    UNCPathRadioButton.PerformClick()
+                    UNCPathRadioButton.Checked = True
                 Case Else
                     ' Do nothing.
             End Select

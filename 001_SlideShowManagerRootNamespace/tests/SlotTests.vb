@@ -11,7 +11,11 @@ Public Class SlotTests
                 Dim slot As SlideShowImageCtl = Session.LoadSlot(form, model, 0, file)
                 Dim configuration As Object = Session.Field(form, "m_" & model & "SlideShowConfiguration").m_Configurations(0)
                 Dim box As PictureBox = slot.PreviewPictureBox
+                ' a second Open whose file dialog is cancelled keeps the slot as it was
+                session.OnDialog(Of Form)(Sub(dialog) dialog.DialogResult = DialogResult.Cancel)
+                slot.OpenFileButton.PerformClick()
 
+                Assert.Equal(file, configuration.m_sLocalImageFileName)
                 Assert.Equal(model & "Directory\slide.png", configuration.m_sRemoteImageFileName)
                 Assert.Equal(file, form.ImagePathToolTip.GetToolTip(box))
                 Assert.True(slot.ClearButton.Enabled)
