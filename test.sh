@@ -13,8 +13,8 @@ dotnet build SlideShowManager.slnx -c Release -nologo || { echo "0 passed, 1 fai
 
 passed=0
 failed=0
-for tests in 002_obsanorSTPadLibNet/tests/bin/Release/net48/obsanor.STPadLibNet.Tests.dll \
-             001_SlideShowManagerRootNamespace/tests/bin/Release/net48/SlideShowManagerRootNamespace.Tests.dll; do
+for tests in obsanor.STPadLibNet/tests/bin/Release/net48/obsanor.STPadLibNet.Tests.dll \
+             SlideShowManagerRootNamespace/tests/bin/Release/net48/SlideShowManagerRootNamespace.Tests.dll; do
     [ -f "$tests" ] || { echo "$tests is missing"; failed=$((failed + 1)); continue; }
     folder=$(dirname "$tests")
     rm -f "$folder/results.xml"
