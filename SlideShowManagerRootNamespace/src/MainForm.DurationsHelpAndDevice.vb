@@ -31,13 +31,13 @@ Partial Public Class MainForm
             ' 1000 = 0 < 100). Text that is not a number, such as text pasted with Ctrl+V, makes
             ' CLng throw, and so does a value too large for a Long; the Catch in the TextChanged
             ' handler shows the message.
-            If CLng(textBox.Text) * 1000 < 100 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND < G_CL_ALPHA_MIN_DURATION Then
                 textBox.Text = CStr(1.0R)
                 textBox.SelectAll()
             End If
             ' Reads the text again, so a value just reset to 1 passes; e.g. "400" becomes "300"
             ' and is stored as 300000 ms.
-            If CLng(textBox.Text) * 1000 > 300000 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND > G_CL_ALPHA_MAX_DURATION Then
                 textBox.Text = CStr(300.0R)
                 textBox.SelectAll()
             End If
@@ -63,11 +63,11 @@ Partial Public Class MainForm
             textBox.SelectAll()
         Else
 
-            If CLng(textBox.Text) * 1000 < 100 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND < G_CL_OMEGA_MIN_DURATION Then
                 textBox.Text = CStr(1.0R)
                 textBox.SelectAll()
             End If
-            If CLng(textBox.Text) * 1000 > 300000 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND > G_CL_OMEGA_MAX_DURATION Then
                 textBox.Text = CStr(300.0R)
                 textBox.SelectAll()
             End If
@@ -93,13 +93,13 @@ Partial Public Class MainForm
             textBox.SelectAll()
         Else
 
-            If CLng(textBox.Text) * 1000 < 100 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND < G_CL_GAMMA_MIN_DURATION Then
                 textBox.Text = CStr(1.0R)
                 textBox.SelectAll()
             End If
             ' Gamma and Delta allow at most 255 s, stored as 255000 ms; Alpha and Omega allow 300
             ' s.
-            If CLng(textBox.Text) * 1000 > 255000 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND > G_CL_GAMMA_MAX_DURATION Then
                 textBox.Text = CStr(255.0R)
                 textBox.SelectAll()
             End If
@@ -125,11 +125,11 @@ Partial Public Class MainForm
             textBox.SelectAll()
         Else
 
-            If CLng(textBox.Text) * 1000 < 100 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND < G_CL_DELTA_MIN_DURATION Then
                 textBox.Text = CStr(1.0R)
                 textBox.SelectAll()
             End If
-            If CLng(textBox.Text) * 1000 > 255000 Then
+            If CLng(textBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND > G_CL_DELTA_MAX_DURATION Then
                 textBox.Text = CStr(255.0R)
                 textBox.SelectAll()
             End If
@@ -353,7 +353,7 @@ Partial Public Class MainForm
             DeltaCheckDurationText(durationTextBox)
             ' Runs after the check, so the text is non-empty and between 1 and 255; e.g. "12"
             ' stores 12000 ms.
-            m_DeltaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * 1000
+            m_DeltaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND
             Cursor = Cursors.Default
         Catch ex As Exception
 
@@ -377,7 +377,7 @@ Partial Public Class MainForm
             Cursor = Cursors.WaitCursor
             Dim durationTextBox As TextBox = CType(sender, TextBox)
             GammaCheckDurationText(durationTextBox)
-            m_GammaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * 1000
+            m_GammaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND
             Cursor = Cursors.Default
         Catch ex As Exception
 
@@ -402,7 +402,7 @@ Partial Public Class MainForm
             Dim durationTextBox As TextBox = CType(sender, TextBox)
             OmegaCheckDurationText(durationTextBox)
             ' The range here is 1 to 300 s; e.g. "300" stores 300000 ms.
-            m_OmegaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * 1000
+            m_OmegaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND
             Cursor = Cursors.Default
         Catch ex As Exception
 
@@ -426,7 +426,7 @@ Partial Public Class MainForm
             Cursor = Cursors.WaitCursor
             Dim durationTextBox As TextBox = CType(sender, TextBox)
             AlphaCheckDurationText(durationTextBox)
-            m_AlphaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * 1000
+            m_AlphaSlideShowConfiguration.m_lDuration = CLng(durationTextBox.Text) * G_CL_DURATION_UNITS_IN_A_SECOND
             Cursor = Cursors.Default
         Catch ex As Exception
 

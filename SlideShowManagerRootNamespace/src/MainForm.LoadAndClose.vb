@@ -287,8 +287,8 @@ Partial Public Class MainForm
                         ' The size passed to LoadPicture differs per model. Alpha uses 768 by 1366
                         ' (portrait), Omega 640 by 480, Gamma 800 by 480, Delta 1280 by 800, and
                         ' Sigma 320 by 160.
-                        ActualSize.Width = 768
-                        ActualSize.Height = 1366
+                        ActualSize.Width = G_CN_ALPHA_WIDTH
+                        ActualSize.Height = G_CN_ALPHA_HEIGHT
                         LoadPicture(SlideShowImageCtl, ActualSize, m_AlphaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
                         ' The same offset variable that was passed to LoadPicture is handed on
                         ' here with the slot index and file name.
@@ -310,7 +310,7 @@ Partial Public Class MainForm
                 Loop While i <= 9
                 ' The stored value is in milliseconds and `/` yields a Double. For example, 5000
                 ' shows as "5" and 2500 as "2.5" in the current culture's format.
-                AlphaDurationTextBox.Text = m_AlphaSlideShowConfiguration.m_lDuration / 1000
+                AlphaDurationTextBox.Text = m_AlphaSlideShowConfiguration.m_lDuration / G_CL_DURATION_UNITS_IN_A_SECOND
                 ' Omega
                 PreviousCtl = Nothing
                 i = 0
@@ -327,8 +327,8 @@ Partial Public Class MainForm
                         AddHandler .ClearButton.Click, New System.EventHandler(AddressOf OmegaClearImage_Click)
                     End With
                     If m_OmegaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName <> String.Empty And File.Exists(m_OmegaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName) Then
-                        ActualSize.Width = 640
-                        ActualSize.Height = 480
+                        ActualSize.Width = G_CN_OMEGA_WIDTH
+                        ActualSize.Height = G_CN_OMEGA_HEIGHT
                         LoadPicture(SlideShowImageCtl, ActualSize, m_OmegaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
                         OmegaSetRemoteNameAndOffset(i, m_OmegaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
 
@@ -344,7 +344,7 @@ Partial Public Class MainForm
 
                     i += 1
                 Loop While i <= 9
-                OmegaDurationTextBox.Text = m_OmegaSlideShowConfiguration.m_lDuration / 1000
+                OmegaDurationTextBox.Text = m_OmegaSlideShowConfiguration.m_lDuration / G_CL_DURATION_UNITS_IN_A_SECOND
                 ' Gamma
                 PreviousCtl = Nothing
                 i = 0
@@ -361,8 +361,8 @@ Partial Public Class MainForm
                         AddHandler .ClearButton.Click, New System.EventHandler(AddressOf GammaClearImage_Click)
                     End With
                     If m_GammaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName <> String.Empty And File.Exists(m_GammaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName) Then
-                        ActualSize.Width = 800
-                        ActualSize.Height = 480
+                        ActualSize.Width = G_CN_GAMMA_WIDTH
+                        ActualSize.Height = G_CN_GAMMA_HEIGHT
                         LoadPicture(SlideShowImageCtl, ActualSize, m_GammaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
                         GammaSetRemoteNameAndOffset(i, m_GammaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
 
@@ -378,7 +378,7 @@ Partial Public Class MainForm
 
                     i += 1
                 Loop While i <= 9
-                GammaDurationTextBox.Text = m_GammaSlideShowConfiguration.m_lDuration / 1000
+                GammaDurationTextBox.Text = m_GammaSlideShowConfiguration.m_lDuration / G_CL_DURATION_UNITS_IN_A_SECOND
                 ' Delta
                 PreviousCtl = Nothing
                 i = 0
@@ -395,8 +395,8 @@ Partial Public Class MainForm
                         AddHandler .ClearButton.Click, New System.EventHandler(AddressOf DeltaClearImage_Click)
                     End With
                     If m_DeltaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName <> String.Empty And File.Exists(m_DeltaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName) Then
-                        ActualSize.Width = 1280
-                        ActualSize.Height = 800
+                        ActualSize.Width = G_CN_DELTA_WIDTH
+                        ActualSize.Height = G_CN_DELTA_HEIGHT
                         LoadPicture(SlideShowImageCtl, ActualSize, m_DeltaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
                         DeltaSetRemoteNameAndOffset(i, m_DeltaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
 
@@ -412,7 +412,7 @@ Partial Public Class MainForm
 
                     i += 1
                 Loop While i <= 30
-                DeltaDurationTextBox.Text = m_DeltaSlideShowConfiguration.m_lDuration / 1000
+                DeltaDurationTextBox.Text = m_DeltaSlideShowConfiguration.m_lDuration / G_CL_DURATION_UNITS_IN_A_SECOND
                 ' Sigma
                 PreviousCtl = Nothing
                 i = 0
@@ -429,8 +429,8 @@ Partial Public Class MainForm
                         AddHandler .ClearButton.Click, New System.EventHandler(AddressOf SigmaClearImage_Click)
                     End With
                     If m_SigmaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName <> String.Empty And File.Exists(m_SigmaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName) Then
-                        ActualSize.Width = 320
-                        ActualSize.Height = 160
+                        ActualSize.Width = G_CN_SIGMA_WIDTH
+                        ActualSize.Height = G_CN_SIGMA_HEIGHT
                         LoadPicture(SlideShowImageCtl, ActualSize, m_SigmaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName, SlideShowImageCtlOffset)
                         ' Sigma records only the remote name, with no offset.
                         SigmaSetRemoteName(i, m_SigmaSlideShowConfiguration.m_Configurations(i).m_sLocalImageFileName)

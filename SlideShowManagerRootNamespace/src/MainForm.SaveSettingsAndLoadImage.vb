@@ -209,8 +209,8 @@ Partial Public Class MainForm
             If nIndex <> -1 Then
                 Dim displaySize As Size
                 Dim offset As Point
-                displaySize.Width = 768
-                displaySize.Height = 1366
+                displaySize.Width = G_CN_ALPHA_WIDTH
+                displaySize.Height = G_CN_ALPHA_HEIGHT
                 ' sImageFileName is empty here, so LoadPicture always shows the file dialog. On
                 ' cancel it stays empty, and the slot keeps its image and both names. If the
                 ' chosen file cannot be opened as a picture, LoadPicture reports that itself and
@@ -247,8 +247,8 @@ Partial Public Class MainForm
                 Dim displaySize As Size
                 Dim offset As Point
                 ' The Omega screen is 640 x 480.
-                displaySize.Width = 640
-                displaySize.Height = 480
+                displaySize.Width = G_CN_OMEGA_WIDTH
+                displaySize.Height = G_CN_OMEGA_HEIGHT
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
                 If sImageFileName <> String.Empty Then
                     m_OmegaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
@@ -281,8 +281,8 @@ Partial Public Class MainForm
                 Dim displaySize As Size
                 Dim offset As Point
                 ' The Gamma screen is 800 x 480.
-                displaySize.Width = 800
-                displaySize.Height = 480
+                displaySize.Width = G_CN_GAMMA_WIDTH
+                displaySize.Height = G_CN_GAMMA_HEIGHT
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
                 If sImageFileName <> String.Empty Then
                     m_GammaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
@@ -315,8 +315,8 @@ Partial Public Class MainForm
                 Dim displaySize As Size
                 Dim offset As Point
                 ' The Delta screen is 1280 x 800.
-                displaySize.Width = 1280
-                displaySize.Height = 800
+                displaySize.Width = G_CN_DELTA_WIDTH
+                displaySize.Height = G_CN_DELTA_HEIGHT
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
                 If sImageFileName <> String.Empty Then
                     m_DeltaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName
@@ -351,8 +351,8 @@ Partial Public Class MainForm
                 Dim offset As Point
                 ' The Sigma screen is 320 x 160. The offset is still computed but not kept,
                 ' because only the remote name is set for Sigma.
-                displaySize.Width = 320
-                displaySize.Height = 160
+                displaySize.Width = G_CN_SIGMA_WIDTH
+                displaySize.Height = G_CN_SIGMA_HEIGHT
                 LoadPicture(imageCtl, displaySize, sImageFileName, offset)
                 If sImageFileName <> String.Empty Then
                     m_SigmaSlideShowConfiguration.m_Configurations(nIndex).m_sLocalImageFileName = sImageFileName

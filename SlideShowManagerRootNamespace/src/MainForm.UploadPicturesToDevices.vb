@@ -74,36 +74,36 @@ Partial Public Class MainForm
                 ' Sigma 4.
                 Select Case nDeviceType
 
-                    Case 1
+                    Case padFactoryType.PFT_SigmaUSB
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeSigmaUSB")
-                        PadTypeTabControl.SelectTab(4)
-                    Case 2
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Sigma)
+                    Case padFactoryType.PFT_SigmaVCOM
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeSigmaVCOM")
-                        PadTypeTabControl.SelectTab(4)
-                    Case 11
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Sigma)
+                    Case padFactoryType.PFT_OmegaUSB
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeOmegaUSB")
-                        PadTypeTabControl.SelectTab(2)
-                    Case 12
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Omega)
+                    Case padFactoryType.PFT_OmegaVCOM
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeOmegaVCOM")
-                        PadTypeTabControl.SelectTab(2)
-                    Case 15
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Omega)
+                    Case padFactoryType.PFT_GammaUSB
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeGammaUSB")
-                        PadTypeTabControl.SelectTab(1)
-                    Case 16
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Gamma)
+                    Case padFactoryType.PFT_GammaVCOM
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeGammaVCOM")
-                        PadTypeTabControl.SelectTab(1)
-                    Case 21
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Gamma)
+                    Case padFactoryType.PFT_DeltaUSB
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeDeltaUSB")
-                        PadTypeTabControl.SelectTab(0)
-                    Case 22
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Delta)
+                    Case padFactoryType.PFT_DeltaVCOM
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeDeltaVCOM")
-                        PadTypeTabControl.SelectTab(0)
-                    Case 31
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Delta)
+                    Case padFactoryType.PFT_AlphaUSB
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeAlphaUSB")
-                        PadTypeTabControl.SelectTab(3)
-                    Case 32
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Alpha)
+                    Case padFactoryType.PFT_AlphaVCOM
                         TypeLabel.Text = g_LocRM.GetString("STAT_TypeAlphaVCOM")
-                        PadTypeTabControl.SelectTab(3)
+                        PadTypeTabControl.SelectTab(tabCtlType.TCT_Alpha)
                     Case Else
                         ' An unsupported type ends the whole call with -1. No device is occupied
                         ' at this point, and the Finally block still resets the labels.
@@ -125,7 +125,7 @@ Partial Public Class MainForm
                 sDeviceVersion = m_STPadLib.DeviceGetVersion(nDeviceCountIndex)
 
                 'Omega
-                If (nDeviceType = 11) Or (nDeviceType = 12) Then
+                If (nDeviceType = padFactoryType.PFT_OmegaUSB) Or (nDeviceType = padFactoryType.PFT_OmegaVCOM) Then
                     ' Only Omega pads are told apart by firmware. The part of the version before
                     ' the first dot selects Omega1 or Omega2, e.g. "2.1.5" gives "2" and
                     ' POT_Omega2. That part is compared with integer cases, so a major version
@@ -163,25 +163,25 @@ Partial Public Class MainForm
                 ' reserving. The table is shared by all devices of the same model in this call, so
                 ' IDs from the previous pad must not carry over.
                 Select Case nDeviceType
-                    Case 31, 32
+                    Case padFactoryType.PFT_AlphaUSB, padFactoryType.PFT_AlphaVCOM
 
                         For nImagesCountIndex = 0 To AlphaSlideShowImagePanel.Controls.Count - 1
                             lSetImageStoreAlpha(nImagesCountIndex) = -1
                         Next
 
-                    Case 11, 12
+                    Case padFactoryType.PFT_OmegaUSB, padFactoryType.PFT_OmegaVCOM
 
                         For nImagesCountIndex = 0 To OmegaSlideShowImagePanel.Controls.Count - 1
                             lSetImageStoreOmega(nImagesCountIndex) = -1
                         Next
 
-                    Case 15, 16
+                    Case padFactoryType.PFT_GammaUSB, padFactoryType.PFT_GammaVCOM
 
                         For nImagesCountIndex = 0 To GammaSlideShowImagePanel.Controls.Count - 1
                             lSetImageStoreGamma(nImagesCountIndex) = -1
                         Next
 
-                    Case 21, 22
+                    Case padFactoryType.PFT_DeltaUSB, padFactoryType.PFT_DeltaVCOM
 
                         For nImagesCountIndex = 0 To DeltaSlideShowImagePanel.Controls.Count - 1
                             lSetImageStoreDelta(nImagesCountIndex) = -1
@@ -189,7 +189,7 @@ Partial Public Class MainForm
                 End Select
 
                 Select Case nDeviceType
-                    Case 31, 32
+                    Case padFactoryType.PFT_AlphaUSB, padFactoryType.PFT_AlphaVCOM
 
                         sErrorDescription = "1"
                         For nImagesCountIndex = 0 To AlphaSlideShowImagePanel.Controls.Count - 1
@@ -275,7 +275,7 @@ Partial Public Class MainForm
                                 ' value is used as that store's ID from here on. A return of 1 is
                                 ' treated as a failed reservation. It is counted and recorded as
                                 ' -1, so the upload loop below leaves that picture out.
-                                lSetImageStore = m_STPadLib.DisplaySetTarget(CType(-1, DisplayTarget))
+                                lSetImageStore = m_STPadLib.DisplaySetTarget(DisplayTarget.NewStandardStore)
                                 If lSetImageStore = 1 Then
                                     lSetImageStore = -1
                                     nImagesStoreErrorCount += 1
@@ -471,7 +471,7 @@ Partial Public Class MainForm
                         ' DisplayConfigSlideShow.
                         m_STPadLib.DisplayConfigSlideShow(sImageIDs, m_AlphaSlideShowConfiguration.m_lDuration)
 
-                    Case 11, 12
+                    Case padFactoryType.PFT_OmegaUSB, padFactoryType.PFT_OmegaVCOM
 
                         sErrorDescription = "8"
                         For nImagesCountIndex = 0 To OmegaSlideShowImagePanel.Controls.Count - 1
@@ -591,7 +591,7 @@ Partial Public Class MainForm
 
                                 ' Same reservation rule as for Alpha: a return of 1 counts as
                                 ' failed and is stored as -1.
-                                lSetImageStore = m_STPadLib.DisplaySetTarget(CType(-1, DisplayTarget))
+                                lSetImageStore = m_STPadLib.DisplaySetTarget(DisplayTarget.NewStandardStore)
                                 If lSetImageStore = 1 Then
                                     lSetImageStore = -1
                                     nImagesStoreErrorCount += 1
@@ -802,7 +802,7 @@ Partial Public Class MainForm
                         End If
 
 
-                    Case 15, 16
+                    Case padFactoryType.PFT_GammaUSB, padFactoryType.PFT_GammaVCOM
 
                         sErrorDescription = "16"
                         For nImagesCountIndex = 0 To GammaSlideShowImagePanel.Controls.Count - 1
@@ -869,7 +869,7 @@ Partial Public Class MainForm
 
                                 ' Same reservation rule: a return of 1 counts as failed and is
                                 ' stored as -1.
-                                lSetImageStore = m_STPadLib.DisplaySetTarget(CType(-1, DisplayTarget))
+                                lSetImageStore = m_STPadLib.DisplaySetTarget(DisplayTarget.NewStandardStore)
                                 If lSetImageStore = 1 Then
                                     lSetImageStore = -1
                                     nImagesStoreErrorCount += 1
@@ -1048,7 +1048,7 @@ Partial Public Class MainForm
                         ' encoded IDs and per-picture durations.
                         m_STPadLib.DisplayConfigSlideShowEx(sImageIDs, sImageDurations)
 
-                    Case 21, 22
+                    Case padFactoryType.PFT_DeltaUSB, padFactoryType.PFT_DeltaVCOM
 
                         sErrorDescription = "23"
                         For nImagesCountIndex = 0 To DeltaSlideShowImagePanel.Controls.Count - 1
@@ -1115,7 +1115,7 @@ Partial Public Class MainForm
 
                                 ' Same reservation rule: a return of 1 counts as failed and is
                                 ' stored as -1.
-                                lSetImageStore = m_STPadLib.DisplaySetTarget(CType(-1, DisplayTarget))
+                                lSetImageStore = m_STPadLib.DisplaySetTarget(DisplayTarget.NewStandardStore)
                                 If lSetImageStore = 1 Then
                                     lSetImageStore = -1
                                     nImagesStoreErrorCount += 1
@@ -1294,7 +1294,7 @@ Partial Public Class MainForm
                         ' encoded IDs and per-picture durations.
                         m_STPadLib.DisplayConfigSlideShowEx(sImageIDs, sImageDurations)
 
-                    Case 1, 2
+                    Case padFactoryType.PFT_SigmaUSB, padFactoryType.PFT_SigmaVCOM
 
                         sErrorDescription = "30"
                         ' Sigma pads use no image stores. Selected pictures are counted for the

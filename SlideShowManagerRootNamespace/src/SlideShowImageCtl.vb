@@ -8,7 +8,7 @@ Public Class SlideShowImageCtl
     ''' <summary>
     ''' Milliseconds. The default of 1000 shows as 1 second.
     ''' </summary>
-    Private m_individualDuration As Int64 = 1000L
+    Private m_individualDuration As Int64 = G_CL_DEFAULT_INDIVIDUAL_DURATION
     ''' <summary>
     ''' The default Running selection maps to the middle combo item.
     ''' </summary>
@@ -194,7 +194,7 @@ Public Class SlideShowImageCtl
             ' Durations are kept in milliseconds and shown in seconds, for example 1000 becomes
             ' "1". Setting Text raises TextChanged, which parses the text back and writes it to
             ' the parent.
-            IndividualDurationTextBox.Text = CStr(IndividualDuration / 1000)
+            IndividualDurationTextBox.Text = CStr(IndividualDuration / G_CL_DURATION_UNITS_IN_A_SECOND)
             ' This relies on the imageShowType values matching the combo item order added in the
             ' constructor. Setting SelectedIndex raises SelectedIndexChanged, which runs the
             ' ImageShowType setter and UpdateParent again.
@@ -428,7 +428,7 @@ Public Class SlideShowImageCtl
             ' Only whole-second text round-trips exactly, for example "3" becomes 3000. Empty or
             ' non-numeric text makes CLng throw, so IndividualDuration and the parent
             ' configuration keep their previous values.
-            IndividualDuration = CLng(ModCtl.Text) * 1000L
+            IndividualDuration = CLng(ModCtl.Text) * G_CL_DURATION_UNITS_IN_A_SECOND
 
             UpdateParent()
         Catch ex As Exception
