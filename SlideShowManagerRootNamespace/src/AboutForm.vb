@@ -1,7 +1,7 @@
 Public NotInheritable Class AboutForm
     Dim m_sApplicationTitle As String
     Sub New()
-        Dim Mmsg As String = "Constructor for About Window."
+        Dim sMethodName As String = "Constructor for About Window."
         ' If reading the title throws, InitializeComponent is skipped and every control stays
         ' Nothing, so Load then fails and shows its own message.
         Try
@@ -14,14 +14,14 @@ Public NotInheritable Class AboutForm
             InitializeComponent()
 
         Catch Exception As Exception
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, "InitializeComponent() for About Window")
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, "InitializeComponent() for About Window")
         End Try
     End Sub
 
     'Load the information
 
     Private Sub AboutForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Mmsg As String = "AboutForm_Load:"
+        Dim sMethodName As String = "AboutForm_Load:"
         Try
 
             Me.Text = g_LocRM.GetString("STR_About") + " " + m_sApplicationTitle
@@ -31,23 +31,23 @@ Public NotInheritable Class AboutForm
             LabelCompanyName.Text = My.Application.Info.CompanyName
             TextBoxDescription.Text = g_LocRM.GetString("STR_AssemblyDescription")
         Catch Exception As Exception
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        Dim Mmsg As String = "OKButton_Click:"
+        Dim sMethodName As String = "OKButton_Click:"
         Try
             ' Enter and Esc also end up here, because this button is both AcceptButton and
             ' CancelButton.
             Me.Close()
         Catch Exception As Exception
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 
     Private Sub LinkLabelURL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelURL.LinkClicked
-        Dim Mmsg As String = "LinkLabelURL_LinkClicked:"
+        Dim sMethodName As String = "LinkLabelURL_LinkClicked:"
         Try
             'the help navigation sequence here; the help can be viewed during the application is running
             Me.Cursor = Cursors.WaitCursor
@@ -62,7 +62,7 @@ Public NotInheritable Class AboutForm
             ' The cursor is reset on failure too, so a failed navigation does not leave the wait
             ' cursor behind.
             Me.Cursor = Cursors.Default
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 
@@ -71,7 +71,7 @@ Public NotInheritable Class AboutForm
     ''' </summary>
     Private Sub HelpMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuItem.Click
         ' This runs on F1: the menu strip is hidden, but the item's shortcut key stays active.
-        Dim Mmsg As String = "HelpMenuItem_Click:"
+        Dim sMethodName As String = "HelpMenuItem_Click:"
         Try
             'the help navigation sequence here; the help can be viewed during the application is running
             Me.Cursor = Cursors.WaitCursor
@@ -82,12 +82,12 @@ Public NotInheritable Class AboutForm
             Me.Cursor = Cursors.Default
         Catch Exception As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 
     Private Sub LinkLabelContactLanrevia_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelContactLanrevia.LinkClicked
-        Dim Mmsg As String = "LinkLabelContactLanrevia_LinkClicked:"
+        Dim sMethodName As String = "LinkLabelContactLanrevia_LinkClicked:"
         Try
             'the help navigation sequence here; the help can be viewed during the application is running
             Me.Cursor = Cursors.WaitCursor
@@ -97,12 +97,12 @@ Public NotInheritable Class AboutForm
             Me.Cursor = Cursors.Default
         Catch Exception As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 
     Private Sub LinkLabelHomepageLanrevia_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelHomepageLanrevia.LinkClicked
-        Dim Mmsg As String = "LinkLabelHomepageLanrevia_LinkClicked:"
+        Dim sMethodName As String = "LinkLabelHomepageLanrevia_LinkClicked:"
         Try
             'the help navigation sequence here; the help can be viewed during the application is running
             Me.Cursor = Cursors.WaitCursor
@@ -112,7 +112,7 @@ Public NotInheritable Class AboutForm
             Me.Cursor = Cursors.Default
         Catch Exception As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(Mmsg + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
+            MsgBox(sMethodName + " " + Exception.Message, MsgBoxStyle.Critical, m_sApplicationTitle)
         End Try
     End Sub
 End Class

@@ -14,7 +14,7 @@ Public Class HelpForm
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New()
-        Dim TraceMessasge As String = "Constructor for Help Window."
+        Dim TraceMessage As String = "Constructor for Help Window."
 
         Try
             ' Get application title for message box.
@@ -27,7 +27,7 @@ Public Class HelpForm
             ' Add any initialization after the InitializeComponent() call.
 
         Catch excep As Exception
-            MsgBox(TraceMessasge & " " & excep.Message, MsgBoxStyle.Critical, "InitializeComponent() for Help Window")
+            MsgBox(TraceMessage & " " & excep.Message, MsgBoxStyle.Critical, "InitializeComponent() for Help Window")
         End Try
 
     End Sub

@@ -130,9 +130,9 @@ Partial Public Class MainForm
                     ' the first dot selects Omega1 or Omega2, e.g. "2.1.5" gives "2" and
                     ' POT_Omega2. That part is compared with integer cases, so a major version
                     ' that is not a number throws and ends in the Catch block.
-                    Dim sypteResult As String() = _
+                    Dim sVersionParts As String() = _
                         Split(sDeviceVersion, ".")
-                    Select Case sypteResult(0)
+                    Select Case sVersionParts(0)
                         Case 1
                             ePadType = MainModule.padOmegaType.POT_Omega1
                         Case 2
