@@ -119,7 +119,7 @@ namespace obsanor.STPadLibNet
 
 					if (m_bIsSTPadLibOwner)
 					{
-						STPadLibDLL.CSTPadCtrl_SetSTPadLib(GetSTPadCtrl(), (IntPtr)0);
+						STPadLibDLL.CSTPadCtrl_SetSTPadLib(GetSTPadCtrl(), IntPtr.Zero);
 						m_STPadLib.DisposeInternal();
 					}
 				}
@@ -146,7 +146,7 @@ namespace obsanor.STPadLibNet
 				}
 				else
 				{
-					STPadLibDLL.CSTPadCtrl_SetSTPadLib(GetSTPadCtrl(), (IntPtr)0);
+					STPadLibDLL.CSTPadCtrl_SetSTPadLib(GetSTPadCtrl(), IntPtr.Zero);
 				}
 			}
 		}
@@ -237,9 +237,9 @@ namespace obsanor.STPadLibNet
 					uint clValue = STPadLibDLL.CSTPadCtrl_GetCtrlOption_BackColor(GetSTPadCtrl());
 
 					return System.Drawing.Color.FromArgb(
-						(int)(byte)clValue,
-						(int)(byte)(clValue >> 8),
-						(int)(byte)(clValue >> 16));
+						(byte)clValue,
+						(byte)(clValue >> 8),
+						(byte)(clValue >> 16));
 				}
 				catch (ObjectDisposedException)
 				{
@@ -251,14 +251,7 @@ namespace obsanor.STPadLibNet
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				uint clValue;
-
-				{
-                    uint rgbShifted = ((uint)value.B << 8);
-                    clValue = (((uint)(value.G) | rgbShifted) << 8);
-				}
-
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_BackColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_BackColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -278,23 +271,16 @@ namespace obsanor.STPadLibNet
 				uint clValue = STPadLibDLL.CSTPadCtrl_GetCtrlOption_RectColor(GetSTPadCtrl());
 
                 return System.Drawing.Color.FromArgb(
-					(int)(byte)clValue,
-					(int)(byte)(clValue >> 8),
-					(int)(byte)(clValue >> 16));
+					(byte)clValue,
+					(byte)(clValue >> 8),
+					(byte)(clValue >> 16));
 			}
 
 			set
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				uint clValue;
-
-				{
-                    uint rgbShifted = ((uint)value.B << 8);
-                    clValue = (((uint)(value.G) | rgbShifted) << 8);
-				}
-
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_RectColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_RectColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -314,23 +300,16 @@ namespace obsanor.STPadLibNet
 				uint clValue = STPadLibDLL.CSTPadCtrl_GetCtrlOption_PenColor(GetSTPadCtrl());
 
 				return System.Drawing.Color.FromArgb(
-					(int)(byte)clValue, 
-					(int)(byte)(clValue >> 8), 
-					(int)(byte)(clValue >> 16));
+					(byte)clValue, 
+					(byte)(clValue >> 8), 
+					(byte)(clValue >> 16));
 			}
 
 			set
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				uint clValue;
-
-				{
-					uint rgbShifted = ((uint)value.B << 8);
-					clValue = (((uint)(value.G) | rgbShifted) << 8);
-				}
-
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenColor(GetSTPadCtrl(), (uint)(value.R) | clValue);
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -453,7 +432,7 @@ namespace obsanor.STPadLibNet
 		{
 			STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-			int nRet = STPadLibDLL.CSTPadCtrl_DeviceOpen(GetSTPadCtrl(), index, ((eraseDisplay == false) ? (uint)0 : (uint)1), 0);
+			int nRet = STPadLibDLL.CSTPadCtrl_DeviceOpen(GetSTPadCtrl(), index, (eraseDisplay ? 1u : 0u), 0);
 
 			STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -1335,7 +1314,7 @@ namespace obsanor.STPadLibNet
 					try
 					{
 						// Window-Handle an Control zuweisen
-						STPadLibDLL.CSTPadCtrl_SetCtrlHandle(GetSTPadCtrl(), (IntPtr)this.Handle);
+						STPadLibDLL.CSTPadCtrl_SetCtrlHandle(GetSTPadCtrl(), this.Handle);
 						System.Drawing.Size sizeCtrl = this.Size;
 						STPadLibDLL.CSTPadCtrl_WindowPosChanged(GetSTPadCtrl(), sizeCtrl.Width, sizeCtrl.Height, true, false);
 					}
