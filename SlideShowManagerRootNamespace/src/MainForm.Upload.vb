@@ -11,8 +11,6 @@ Partial Public Class MainForm
         Dim sLine As String
         Dim lIndex As Long
 
-        Dim iCurrAmountOfPictures As Integer
-        Dim iPrevAmountOfPictures As Integer
         Dim iTotalAmountOfPictures As Integer
         Dim iAmountOfAlphaPictures As Integer
         Dim iAmountOfOmegaPictures As Integer
@@ -44,27 +42,27 @@ Partial Public Class MainForm
             Else
                 ' Indexes m_Configurations by panel control count. The configuration list must
                 ' hold at least as many entries as the panel has controls, or this throws.
-                For lIndex = 0 To CLng(AlphaSlideShowImagePanel.Controls.Count - 1)
+                For lIndex = 0 To AlphaSlideShowImagePanel.Controls.Count - 1
                     If m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                         iAmountOfAlphaPictures += 1
                     End If
                 Next lIndex
-                For lIndex = 0 To CLng(OmegaSlideShowImagePanel.Controls.Count - 1)
+                For lIndex = 0 To OmegaSlideShowImagePanel.Controls.Count - 1
                     If m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                         iAmountOfOmegaPictures += 1
                     End If
                 Next lIndex
-                For lIndex = 0 To CLng(GammaSlideShowImagePanel.Controls.Count - 1)
+                For lIndex = 0 To GammaSlideShowImagePanel.Controls.Count - 1
                     If m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                         iAmountOfGammaPictures += 1
                     End If
                 Next lIndex
-                For lIndex = 0 To CLng(DeltaSlideShowImagePanel.Controls.Count - 1)
+                For lIndex = 0 To DeltaSlideShowImagePanel.Controls.Count - 1
                     If m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                         iAmountOfDeltaPictures += 1
                     End If
                 Next lIndex
-                For lIndex = 0 To CLng(SigmaSlideShowImagePanel.Controls.Count - 1)
+                For lIndex = 0 To SigmaSlideShowImagePanel.Controls.Count - 1
                     If m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                         iAmountOfSigmaPictures += 1
                     End If
@@ -185,7 +183,7 @@ Partial Public Class MainForm
                         Directory.CreateDirectory(sNetworkDriveName & "SigmaDirectory\")
 
                         ' Copy for all labels the associated images to the target filenames.
-                        For lIndex = 0 To CLng(AlphaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To AlphaSlideShowImagePanel.Controls.Count - 1
                             If m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 ' An existing target is kept rather than overwritten. After the
                                 ' folders were emptied, this only happens when entries share a
@@ -202,7 +200,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(OmegaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To OmegaSlideShowImagePanel.Controls.Count - 1
                             If m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkDriveName & m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkDriveName & m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -211,7 +209,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(GammaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To GammaSlideShowImagePanel.Controls.Count - 1
                             If m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkDriveName & m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkDriveName & m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -220,7 +218,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(DeltaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To DeltaSlideShowImagePanel.Controls.Count - 1
                             If m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkDriveName & m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkDriveName & m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -229,7 +227,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(SigmaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To SigmaSlideShowImagePanel.Controls.Count - 1
                             If m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkDriveName & m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkDriveName & m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -345,7 +343,7 @@ Partial Public Class MainForm
                         Directory.CreateDirectory(sNetworkPath & "SigmaDirectory\")
 
                         ' Copy for all labels the associated images to the target filenames.
-                        For lIndex = 0 To CLng(AlphaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To AlphaSlideShowImagePanel.Controls.Count - 1
                             If m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkPath & m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkPath & m_AlphaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -354,7 +352,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(OmegaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To OmegaSlideShowImagePanel.Controls.Count - 1
                             If m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkPath & m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkPath & m_OmegaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -363,7 +361,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(GammaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To GammaSlideShowImagePanel.Controls.Count - 1
                             If m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkPath & m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkPath & m_GammaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -372,7 +370,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(DeltaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To DeltaSlideShowImagePanel.Controls.Count - 1
                             If m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkPath & m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkPath & m_DeltaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)
@@ -381,7 +379,7 @@ Partial Public Class MainForm
                                 Refresh()
                             End If
                         Next lIndex
-                        For lIndex = 0 To CLng(SigmaSlideShowImagePanel.Controls.Count - 1)
+                        For lIndex = 0 To SigmaSlideShowImagePanel.Controls.Count - 1
                             If m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName <> String.Empty Then
                                 If Not System.IO.File.Exists(sNetworkPath & m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName) Then
                                     System.IO.File.Copy(m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sLocalImageFileName, sNetworkPath & m_SigmaSlideShowConfiguration.m_Configurations(CInt(lIndex)).m_sRemoteImageFileName)

@@ -43,7 +43,7 @@ Public Class MappingKindDlg
             ' Add any initialization after the InitializeComponent() call.
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), "InitializeComponent() for MappingKind Window")
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "InitializeComponent() for MappingKind Window")
         End Try
 
     End Sub
@@ -87,7 +87,7 @@ Public Class MappingKindDlg
             UserPasswordTextBox.Text = m_UNCPathConfiguration.m_sUserPassword
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
 
@@ -145,7 +145,7 @@ Public Class MappingKindDlg
                             ' {0} takes the folder and {1} the full name of the file that is left
                             ' behind.
                             MsgBox(String.Format(g_LocRM.GetString("STR_PermissionsNotAllowDeletingFile"), sPath, sRootedTestFileName), _
-                                   CType(MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+                                   MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, m_sApplicationTitle)
                         End Try
                         ' File could be created
                         ' So, negotiations can be realized without problems.
@@ -210,7 +210,7 @@ Public Class MappingKindDlg
                             ' The message shows the UNC path the user entered rather than the
                             ' temporary drive letter, which is removed by the unmap below.
                             MsgBox(String.Format(g_LocRM.GetString("STR_PermissionsNotAllowDeletingFile"), m_UNCPathConfiguration.m_sPath, sRootedTestFileName), _
-                                   CType(MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+                                   MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, m_sApplicationTitle)
                         End Try
                         ' File could be created
                         ' So, negotiations can be realized without problems.
@@ -231,7 +231,7 @@ Public Class MappingKindDlg
             End Select
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
         Return IsPossibleToConnect
@@ -267,10 +267,10 @@ Public Class MappingKindDlg
                 Select Case m_ePathMappingKind
 
                     Case pathMappingKind.PMK_MappedNetworkDrive
-                        MsgBox(String.Format(sAlertMessage, m_MappedNetworkDriveConfiguration.m_sPath), CType(MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+                        MsgBox(String.Format(sAlertMessage, m_MappedNetworkDriveConfiguration.m_sPath), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, m_sApplicationTitle)
 
                     Case pathMappingKind.PMK_UNCPath
-                        MsgBox(String.Format(sAlertMessage, m_UNCPathConfiguration.m_sPath), CType(MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+                        MsgBox(String.Format(sAlertMessage, m_UNCPathConfiguration.m_sPath), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, m_sApplicationTitle)
 
                     Case Else
                         ' Severe problem: should not happen!
@@ -283,7 +283,7 @@ Public Class MappingKindDlg
 
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
@@ -298,7 +298,7 @@ Public Class MappingKindDlg
             Me.Close()
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
 
@@ -323,7 +323,7 @@ Public Class MappingKindDlg
             m_UNCPathConfiguration = New CUNCPath(tCUNCPathConfiguration)
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
@@ -343,7 +343,7 @@ Public Class MappingKindDlg
             rtCUNCPathConfiguration = m_UNCPathConfiguration
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
@@ -366,7 +366,7 @@ Public Class MappingKindDlg
             End If
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
 
@@ -386,7 +386,7 @@ Public Class MappingKindDlg
 
 
         Catch ex As Exception
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
@@ -428,7 +428,7 @@ Public Class MappingKindDlg
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
@@ -469,7 +469,7 @@ Public Class MappingKindDlg
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
 
@@ -495,7 +495,7 @@ Public Class MappingKindDlg
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(sFunctionName + " " + ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), m_sApplicationTitle)
+            MsgBox(sFunctionName + " " + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_sApplicationTitle)
         End Try
 
     End Sub
