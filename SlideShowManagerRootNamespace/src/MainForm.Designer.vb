@@ -13,7 +13,7 @@ Partial Class MainForm
         Me.ToolStripHelpAboutSeparator = New System.Windows.Forms.ToolStripSeparator
         Me.HelpAboutMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.DeviceGroupBox = New System.Windows.Forms.GroupBox
-        Me.ArtOfDevicesComboBox = New System.Windows.Forms.ComboBox
+        Me.KindOfDevicesComboBox = New System.Windows.Forms.ComboBox
         Me.UploadToAllButton = New System.Windows.Forms.Button
         Me.UploadProgressBar = New System.Windows.Forms.ProgressBar
         Me.ConnectionLabel = New System.Windows.Forms.Label
@@ -116,7 +116,7 @@ Partial Class MainForm
         'DeviceGroupBox
         '
         Me.DeviceGroupBox.BackColor = System.Drawing.Color.Beige
-        Me.DeviceGroupBox.Controls.Add(Me.ArtOfDevicesComboBox)
+        Me.DeviceGroupBox.Controls.Add(Me.KindOfDevicesComboBox)
         Me.DeviceGroupBox.Controls.Add(Me.UploadToAllButton)
         Me.DeviceGroupBox.Controls.Add(Me.UploadProgressBar)
         Me.DeviceGroupBox.Controls.Add(Me.ConnectionLabel)
@@ -131,13 +131,13 @@ Partial Class MainForm
         Me.DeviceGroupBox.TabStop = False
         Me.DeviceGroupBox.Text = "Local Signature Pads:"
         '
-        'ArtOfDevicesComboBox
+        'KindOfDevicesComboBox
         '
-        Me.ArtOfDevicesComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.ArtOfDevicesComboBox.Location = New System.Drawing.Point(15, 46)
-        Me.ArtOfDevicesComboBox.Name = "ArtOfDevicesComboBox"
-        Me.ArtOfDevicesComboBox.Size = New System.Drawing.Size(216, 21)
-        Me.ArtOfDevicesComboBox.TabIndex = 0
+        Me.KindOfDevicesComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.KindOfDevicesComboBox.Location = New System.Drawing.Point(15, 46)
+        Me.KindOfDevicesComboBox.Name = "KindOfDevicesComboBox"
+        Me.KindOfDevicesComboBox.Size = New System.Drawing.Size(216, 21)
+        Me.KindOfDevicesComboBox.TabIndex = 0
         '
         'UploadToAllButton
         '

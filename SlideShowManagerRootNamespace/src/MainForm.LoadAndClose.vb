@@ -499,12 +499,12 @@ Partial Public Class MainForm
                 GammaDurationTextBox.Location = ScrollablePanelOffset
                 DeltaDurationTextBox.Location = ScrollablePanelOffset
 
-                ArtOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_USBDevices"))
-                ArtOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_VCOMDevices"))
-                ArtOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_AllDevices"))
+                KindOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_USBDevices"))
+                KindOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_VCOMDevices"))
+                KindOfDevicesComboBox.Items.Add(g_LocRM.GetString("STR_AllDevices"))
                 ' The items must exist before an index is set. Index 0 selects the USB entry, and
                 ' setting SelectedIndex raises SelectedIndexChanged for any attached handler.
-                ArtOfDevicesComboBox.SelectedIndex = 0
+                KindOfDevicesComboBox.SelectedIndex = 0
 
             End If
 

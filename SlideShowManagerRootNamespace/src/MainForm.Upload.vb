@@ -447,7 +447,7 @@ Partial Public Class MainForm
             ' SelectedIndex is cast directly to kindOfDevices, so the combo box items must be in
             ' enum order. Any value other than the two named members, including -1 for no
             ' selection, falls to Case Else.
-            UploadPicturesToAllDevices(CType(ArtOfDevicesComboBox.SelectedIndex, kindOfDevices))
+            UploadPicturesToAllDevices(CType(KindOfDevicesComboBox.SelectedIndex, kindOfDevices))
             Cursor = Cursors.Default
         Catch ex As Exception
             Cursor = Cursors.Default

@@ -50,7 +50,7 @@ Partial Public Class MainForm
     Friend WithEvents SerialNumberLabel As System.Windows.Forms.Label
     Friend WithEvents FirmwareLabel As System.Windows.Forms.Label
     Friend WithEvents TypeLabel As System.Windows.Forms.Label
-    Friend WithEvents ArtOfDevicesComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents KindOfDevicesComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents HelpDocumentationMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripHelpAboutSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents PadTypeTabControl As System.Windows.Forms.TabControl

@@ -13,7 +13,7 @@ Public Class StartTests
                                                form.SigmaSlideShowImagePanel.Controls.Count})
             Assert.Equal({"Delta", "Gamma", "Omega", "Alpha", "Sigma"}, form.PadTypeTabControl.TabPages.Cast(Of TabPage)().Select(Function(page) page.Text))
             Assert.Equal({"1", "1", "1", "1"}, {form.AlphaDurationTextBox.Text, form.OmegaDurationTextBox.Text, form.GammaDurationTextBox.Text, form.DeltaDurationTextBox.Text})
-            Assert.Equal({"USB pads", "VCOM pads", "All pads"}, form.ArtOfDevicesComboBox.Items.Cast(Of String)())
+            Assert.Equal({"USB pads", "VCOM pads", "All pads"}, form.KindOfDevicesComboBox.Items.Cast(Of String)())
             Assert.Equal("&File", form.FileMenuItem.Text)
             Assert.Equal("SlideShow-Manager", form.Text)
             form.Close()

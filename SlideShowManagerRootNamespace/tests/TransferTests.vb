@@ -32,7 +32,7 @@ Public Class TransferTests
             session.OnMessage = Sub(text) labelsAtQuestion.Add(Labels(form))
             session.AnswerQuestion(DialogResult.Yes)
             session.AnswerQuestion(DialogResult.No)
-            form.ArtOfDevicesComboBox.SelectedIndex = 2
+            form.KindOfDevicesComboBox.SelectedIndex = 2
 
             form.UploadToAllButton.PerformClick()
 
@@ -61,14 +61,14 @@ Public Class TransferTests
                     SetImage(local, "Omega", 2, omega, 1)
                 End Sub)
             Dim form As MainForm = session.Start()
-            form.ArtOfDevicesComboBox.SelectedIndex = 0
+            form.KindOfDevicesComboBox.SelectedIndex = 0
             session.AnswerQuestion(DialogResult.No)
             session.AnswerQuestion(DialogResult.No)
             form.UploadToAllButton.PerformClick()
             session.AnswerQuestion(DialogResult.Yes)
             session.AnswerQuestion(DialogResult.No)
             form.UploadToAllButton.PerformClick()
-            form.ArtOfDevicesComboBox.SelectedIndex = 1
+            form.KindOfDevicesComboBox.SelectedIndex = 1
             form.UploadToAllButton.PerformClick()
 
             Assert.Equal({"The pad O1000012 is an Omega 1: it ignores images shown at the beginning or the end and individual intervals. Play the slideshow anyway?",
