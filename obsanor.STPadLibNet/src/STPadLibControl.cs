@@ -251,7 +251,7 @@ namespace obsanor.STPadLibNet
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_BackColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_BackColor(GetSTPadCtrl(), STPadLib.ToColorRef(value));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -280,7 +280,7 @@ namespace obsanor.STPadLibNet
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_RectColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_RectColor(GetSTPadCtrl(), STPadLib.ToColorRef(value));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
@@ -309,7 +309,7 @@ namespace obsanor.STPadLibNet
 			{
 				STPadLibDLL.CSTPadCtrl_Lock(GetSTPadCtrl());
 
-				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenColor(GetSTPadCtrl(), (uint)(value.B << 16 | value.G << 8 | value.R));
+				STPadLibDLL.CSTPadCtrl_SetCtrlOption_PenColor(GetSTPadCtrl(), STPadLib.ToColorRef(value));
 
 				STPadLibDLL.CSTPadCtrl_Unlock(GetSTPadCtrl());
 
